@@ -1,0 +1,50 @@
+Partial Class Frm_ScripGPIB
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
+    Friend WithEvents PrintLoggToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveLoggAsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ClearLoggToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewHelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents cb_NoScript As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents btn_Connect As System.Windows.Forms.Button
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents tb_TimeOut As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents cb_ClearLogg As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_TimeStamp As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_BlackGreen As System.Windows.Forms.CheckBox
+    Friend WithEvents bt_ConnExp As System.Windows.Forms.Button
+    Friend WithEvents btm_ComExp As System.Windows.Forms.Button
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents cb_ExclusiveLock As System.Windows.Forms.CheckBox
+    Friend WithEvents btn_DeviceClear As System.Windows.Forms.Button
+    Friend WithEvents cb_VisaAdr As System.Windows.Forms.ComboBox
+    Friend WithEvents tb_LineNumbers As System.Windows.Forms.TextBox
+    Friend WithEvents tmr_LineNumber As System.Windows.Forms.Timer
+    Friend WithEvents InsertToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CommentToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DDispToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoopToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NextToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LogToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BtreakpointBToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WaitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VisaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents cb_LessCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents cmb_EOL As System.Windows.Forms.ComboBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents SettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoadSettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveSettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DefaultSettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveDefaultsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class
