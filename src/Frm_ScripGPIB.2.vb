@@ -116,6 +116,42 @@ Partial Public Class Frm_ScripGPIB
         End If
     End Sub
 
+    ''' <summary>
+    ''' Numbers the lines of the script, 1 to n, in the box left of it.
+    ''' </summary>
+    Private Sub AddLineNumbers()
+        tb_LineNumbers.Lines = Enumerable.Range(1, tb_Script.Lines.Length).Select(Function(n) n.ToString).ToArray
+    End Sub
+
+    Private Function FirstVisibleLine(ByVal box As TextBox) As Integer
+        Return box.GetLineFromCharIndex(box.GetCharIndexFromPosition(New Point(1, 1)))
+    End Function
+
+    ''' <summary>
+    ''' Keeps the numbers in step with the script while the user types and scrolls.
+    ''' </summary>
+    Private Sub Tmr_LineNumber_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmr_LineNumber.Tick
+        If tb_LineNumbers.Lines.Length <> tb_Script.Lines.Length Then
+            AddLineNumbers()
+        End If
+        Dim firstLine As Integer = FirstVisibleLine(tb_Script)
+        If FirstVisibleLine(tb_LineNumbers) <> firstLine AndAlso firstLine < tb_LineNumbers.Lines.Length Then
+            ' Scrolling to the end first makes ScrollToCaret put the first visible line at the top.
+            tb_LineNumbers.Select(tb_LineNumbers.TextLength, 0)
+            tb_LineNumbers.ScrollToCaret()
+            tb_LineNumbers.Select(tb_LineNumbers.GetFirstCharIndexFromLine(firstLine), 0)
+            tb_LineNumbers.ScrollToCaret()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Each item of the Insert menu puts its command word at the caret of the script.
+    ''' </summary>
+    Private Sub InsertItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CommentToolStripMenuItem.Click, OutToolStripMenuItem.Click, InToolStripMenuItem.Click, DDispToolStripMenuItem.Click, LoopToolStripMenuItem.Click, NextToolStripMenuItem.Click, LogToolStripMenuItem.Click, BtreakpointBToolStripMenuItem.Click, WaitToolStripMenuItem.Click, VisaToolStripMenuItem.Click
+        Dim words() As String = {"// ", "OUT ", "IN ", "DISP ", "LOOP ", "NEXT", "LOG ", "*B", "WAIT ", "VISA "}
+        tb_Script.SelectedText = words(InsertToolStripMenuItem.DropDownItems.IndexOf(sender))
+    End Sub
+
 #End Region
 
 End Class

@@ -133,6 +133,25 @@ Partial Public Class Frm_ScripGPIB
         g_Restore()
     End Sub
 
+    ''' <summary>
+    ''' Puts the run controls back to their idle state after an error has halted the script, so a
+    ''' new run can start also when Execution logging is off and Op_Stop was not called.
+    ''' </summary>
+    Private Sub g_Restore()
+        btn_Run.Enabled = True
+        btn_Pause.Enabled = False
+        btn_Cont.Enabled = False
+        btn_Step.Enabled = True
+        btn_Stop.Enabled = False
+        tb_Speed.Enabled = True
+        cb_NoScript.Enabled = True
+        RunToolStripMenuItem.Enabled = True
+        PauseToolStripMenuItem.Enabled = False
+        ContinueToolStripMenuItem.Enabled = False
+        StepToolStripMenuItem.Enabled = True
+        StopToolStripMenuItem.Enabled = False
+    End Sub
+
     Private Sub Op_Nop(ByVal arg As String)
         'no operation
     End Sub
@@ -563,9 +582,16 @@ Partial Public Class Frm_ScripGPIB
     End Sub
 
     Public Sub Op_Out(ByVal argstr As String)
-        Dim outstr As String
         StopTimer()
-        outstr = MakeArgument(argstr)
+        StringToOpenVisa(MakeArgument(argstr))
+    End Sub
+
+    ''' <summary>
+    ''' Sends outstr as it stands to the open session. DoCommand sends a line that is no script
+    ''' command this way, and OUT sends its joined argument.
+    ''' </summary>
+    Private Sub StringToOpenVisa(ByVal outstr As String)
+        StopTimer()
         If g_OpenedVisaSession > 0 Then
             ' _eolSequence is appended to every command but is not shown in the log.
             Mv_SendVISA(outstr & _eolSequence, g_OpenedVisaSession)
@@ -585,6 +611,19 @@ Partial Public Class Frm_ScripGPIB
             Exit Sub
         End If
         StartTimer()
+    End Sub
+
+    ''' <summary>
+    ''' Applies the Timeout (ms) box to the open session, or c_Timeout when the box holds no number.
+    ''' </summary>
+    Private Sub SetTimeOut()
+        If g_OpenedVisaSession > 0 Then
+            If IsNumeric(tb_TimeOut.Text) Then
+                Mv_SetTimeOut(g_OpenedVisaSession, CInt(tb_TimeOut.Text))
+            Else
+                Mv_SetTimeOut(g_OpenedVisaSession, c_Timeout)
+            End If
+        End If
     End Sub
 
     Public Sub Op_In(ByVal argstr As String)
@@ -700,9 +739,8 @@ Partial Public Class Frm_ScripGPIB
         Dim varvalue As Int32
         Dim index As Integer
         StopTimer()
-        ' A limit of -1 marks no active loop. A LOOP written with limit -1 is therefore also
-        ' reported as NEXT without LOOP.
-        If g_LoopLimit = -1 Then
+        ' Run and Step set g_LoopRow to -1, which marks no active loop.
+        If g_LoopRow = -1 Then
             ErrorDisplay("NEXT without LOOP")
             Exit Sub
         End If

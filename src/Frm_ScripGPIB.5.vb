@@ -144,7 +144,7 @@ Partial Public Class Frm_ScripGPIB
         End Try
 
         ' The index is 1-based, so 1 reads g_StatBuffer(0).
-        If ((arrayIndex - 1 < 0) Or (arrayIndex - 1 > g_StatIndex)) Then
+        If ((arrayIndex - 1 < 0) Or (arrayIndex - 1 >= g_StatIndex)) Then
             ErrorDisplay("Index out of bounds")
             Exit Sub
         End If
@@ -601,6 +601,7 @@ Partial Public Class Frm_ScripGPIB
             g_Variables(1, varIndex2) = l_numBytes.ToString
 
         Else
+            varIndex2 = g_VariableIndex
             g_VariableIndex = g_VariableIndex + 1
             g_Variables(0, varIndex2) = l_str.ToUpper
             g_Variables(1, varIndex2) = l_numBytes.ToString
@@ -657,6 +658,7 @@ Partial Public Class Frm_ScripGPIB
             g_Variables(1, varIndex2) = l_numWords.ToString
 
         Else
+            varIndex2 = g_VariableIndex
             g_VariableIndex = g_VariableIndex + 1
             g_Variables(0, varIndex2) = l_str.ToUpper
             g_Variables(1, varIndex2) = l_numWords.ToString

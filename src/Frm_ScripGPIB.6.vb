@@ -340,15 +340,15 @@ Partial Public Class Frm_ScripGPIB
                 End If
 
             Catch ex As Exception
-                ' Rethrows as a plain Exception that carries only the message. Callers catch
-                ' Exception and show their own error text.
-                Throw New Exception(ex.Message)
+                ' Rethrows as a FormatException that carries only the message. Callers catch it
+                ' and show their own error text.
+                Throw New FormatException(ex.Message)
             End Try
         Else
             Try
                 Return Convert.ToDecimal(stringToConvert)
             Catch ex As Exception
-                Throw New Exception(ex.Message)
+                Throw New FormatException(ex.Message)
             End Try
         End If
     End Function
@@ -359,7 +359,7 @@ Partial Public Class Frm_ScripGPIB
             ' "3.5" gives 4. Values outside the Int32 range throw.
             Return Convert.ToInt32(getNumber(stringToConvert))
         Catch ex As Exception
-            Throw New Exception(ex.Message)
+            Throw New FormatException(ex.Message)
         End Try
     End Function
 
@@ -400,6 +400,18 @@ Partial Public Class Frm_ScripGPIB
 
     Private Sub StopToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles StopToolStripMenuItem.Click
         Btn_Stop_Click(sender, e)
+    End Sub
+
+    Private Sub PauseToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PauseToolStripMenuItem.Click
+        Btn_Pause_Click(sender, e)
+    End Sub
+
+    Private Sub ContinueToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContinueToolStripMenuItem.Click
+        Btn_Cont_Click(sender, e)
+    End Sub
+
+    Private Sub StepToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles StepToolStripMenuItem.Click
+        Btn_Step_Click(sender, e)
     End Sub
 
     Private Sub Tb_Script_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tb_Script.Click
@@ -678,6 +690,10 @@ Partial Public Class Frm_ScripGPIB
 
     End Sub
 
+    Private Sub ViewHelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewHelpToolStripMenuItem.Click
+        Help.ShowDialog()
+    End Sub
+
     ''' <summary>
     ''' Cut and Undo act only on the script, speed and output boxes. For the address and timeout
     ''' boxes they do nothing.
@@ -931,5 +947,122 @@ Partial Public Class Frm_ScripGPIB
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' Connects to the address in cb_VisaAdr, with the Exclusive Lock checkbox as the lock. While
+    ''' connected the button reads Disconnect, and a click closes the session again.
+    ''' </summary>
+    Private Sub Btn_Connect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Connect.Click
+        If g_ConnectedVisa <> "" Then
+            Mv_CloseVisa(g_OpenedVisaSession)
+            g_OpenedVisaSession = 0
+            g_Connected = False
+            g_ConnectedVisa = ""
+            btn_Connect.Text = "Connect"
+            btn_DeviceClear.Enabled = False
+            Exit Sub
+        End If
+        ' A session that a script left open is closed first.
+        Mv_CloseVisa(g_OpenedVisaSession)
+        If Mv_OpenVisa(cb_VisaAdr.Text, g_OpenedVisaSession, cb_ExclusiveLock.Checked) = False Then
+            ErrorDisplayNoRow("Couldn't connect to " + cb_VisaAdr.Text + vbCrLf + vbCrLf + "Error: " & g_VisaErrorStr)
+            Exit Sub
+        End If
+        g_Connected = True
+        g_ConnectedVisa = cb_VisaAdr.Text
+        If Not cb_VisaAdr.Items.Contains(g_ConnectedVisa) Then
+            cb_VisaAdr.Items.Add(g_ConnectedVisa)
+        End If
+        btn_Connect.Text = "Disconnect"
+        btn_DeviceClear.Enabled = True
+        SetTimeOut()
+        If cb_GPIBWite.Checked Then
+            AddTimeStamp()
+            tb_Output.Text += " ***> " & g_ConnectedVisa
+            scrollLogEnd()
+        End If
+    End Sub
+
+    Private Sub Btn_DeviceClear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_DeviceClear.Click
+        Op_DevClr("")
+    End Sub
+
+    Private Sub Cmb_EOL_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmb_EOL.SelectedIndexChanged
+        If cmb_EOL.SelectedIndex >= 0 Then
+            Op_Eol(EolNames(cmb_EOL.SelectedIndex))
+        End If
+    End Sub
+
+#Region " Settings "
+    ''' <summary>
+    ''' The names Op_Eol takes and their sequences, in the order of the cmb_EOL entries.
+    ''' </summary>
+    ReadOnly EolNames() As String = {"LF", "CR", "CRLF", "LFCR"}
+    ReadOnly EolSequences() As String = {vbLf, vbCr, vbCrLf, vbLf & vbCr}
+
+    Private Sub Frm_ScripGPIB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' The combo shows the sequence in effect, CRLF until a setting says otherwise.
+        Op_Eol("CRLF")
+        LoadSetting("last.txt")
+        tmr_LineNumber.Start()
+    End Sub
+
+    Private Function SettingBoxes() As CheckBox()
+        Return {cb_Execution, cb_TraceRow, cb_GPIBWite, cb_GPIBRead, cb_TimeStamp, cb_ClearLogg, cb_BlackGreen, cb_NoScript, cb_LessCheck, cb_ExclusiveLock}
+    End Function
+
+    ''' <summary>
+    ''' Writes the run options to a plain text file, one setting a line: the checkboxes of
+    ''' SettingBoxes, then Speed, Timeout, the EOL sequence and the VISA address.
+    ''' </summary>
+    Private Sub SaveSetting(ByVal fileName As String)
+        Dim lines As New List(Of String)
+        For Each box As CheckBox In SettingBoxes()
+            lines.Add(box.Checked.ToString)
+        Next
+        lines.AddRange({tb_Speed.Text, tb_TimeOut.Text, EolNames(Array.IndexOf(EolSequences, _eolSequence)), cb_VisaAdr.Text})
+        File.WriteAllLines(fileName, lines)
+    End Sub
+
+    ''' <summary>
+    ''' Applies the settings that SaveSetting wrote. A missing file leaves the settings as they are.
+    ''' </summary>
+    Private Sub LoadSetting(ByVal fileName As String)
+        If Not File.Exists(fileName) Then Exit Sub
+        Dim lines() As String = File.ReadAllLines(fileName)
+        Dim boxes() As CheckBox = SettingBoxes()
+        For i As Integer = 0 To boxes.Length - 1
+            boxes(i).Checked = CBool(lines(i))
+        Next
+        tb_Speed.Text = lines(boxes.Length)
+        tb_TimeOut.Text = lines(boxes.Length + 1)
+        Op_Eol(lines(boxes.Length + 2))
+        cb_VisaAdr.Text = lines(boxes.Length + 3)
+    End Sub
+
+    Private Sub LoadSettingsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LoadSettingsToolStripMenuItem.Click
+        Dim dlg As New OpenFileDialog
+        dlg.Filter = "txt files (*.txt)|*.txt|All files (*.*)|*.*"
+        If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            LoadSetting(dlg.FileName)
+        End If
+    End Sub
+
+    Private Sub SaveSettingsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveSettingsToolStripMenuItem.Click
+        Dim dlg As New SaveFileDialog
+        dlg.Filter = "txt files (*.txt)|*.txt|All files (*.*)|*.*"
+        If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            SaveSetting(dlg.FileName)
+        End If
+    End Sub
+
+    Private Sub SaveDefaultsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveDefaultsToolStripMenuItem.Click
+        SaveSetting("default.txt")
+    End Sub
+
+    Private Sub DefaultSettingsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DefaultSettingsToolStripMenuItem.Click
+        LoadSetting("default.txt")
+    End Sub
+#End Region
 
 End Class

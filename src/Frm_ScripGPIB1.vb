@@ -332,7 +332,7 @@ Partial Public Class Frm_ScripGPIB
             g_Variables(1, phase) &= operand
         Else
             g_Variables(0, g_VariableIndex) = arg.ToUpper
-            g_Variables(1, g_VariableIndex) = g_Variables(1, phase) & operand
+            g_Variables(1, g_VariableIndex) = operand
             g_VariableIndex += 1
         End If
 
@@ -678,9 +678,9 @@ Partial Public Class Frm_ScripGPIB
         Dim i As Integer
 
         g_StatIndex = 0
-        ' This clears 2000 entries, so g_StatBuffer must hold at least that many. g_StatSize
-        ' separately limits how many values Stat+ accepts.
-        For i = 0 To 1999
+        ' This clears the whole buffer, whatever size STATBUFFER gave it. g_StatSize separately
+        ' limits how many values Stat+ accepts.
+        For i = 0 To g_StatBuffer.GetUpperBound(0)
             g_StatBuffer(i) = 0
         Next
     End Sub
