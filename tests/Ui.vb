@@ -25,9 +25,16 @@ Module Ui
         Return form
     End Function
 
-    ''' <summary>The main form with its starting settings: no last.txt from an earlier test.</summary>
+    Private Guard As Answering
+
+    ''' <summary>
+    ''' The main form with its starting settings: no last.txt from an earlier test. A guard closes
+    ''' each dialog that the test doesn't answer, so a broken job fails instead of waiting.
+    ''' </summary>
     Function StartForm() As Frm_ScripGPIB
         IO.File.Delete("last.txt")
+        If Guard IsNot Nothing Then Guard.Dispose()
+        Guard = New Answering(isGuard:=True)
         Return Launch()
     End Function
 
@@ -73,7 +80,7 @@ Module Ui
     ''' <summary>
     ''' While it lives, hands each modal dialog that opens to reply, then closes it if reply left it
     ''' open. The texts of the dialogs are kept in Seen: a message box's message, the text box of a
-    ''' message dialog, else the title.
+    ''' message dialog, else the title. A guard stays idle while another Answering lives.
     ''' </summary>
     Friend Class Answering
         Implements IDisposable
@@ -81,13 +88,18 @@ Module Ui
         Public ReadOnly Seen As New List(Of String)
         Private ReadOnly Reply As Action(Of Form)
         Private WithEvents Poll As New Timer With {.Interval = 20}
+        Private ReadOnly IsGuard As Boolean
+        Private Shared Answerers As Integer
 
-        Sub New(Optional ByVal reply As Action(Of Form) = Nothing)
+        Sub New(Optional ByVal reply As Action(Of Form) = Nothing, Optional ByVal isGuard As Boolean = False)
             Me.Reply = reply
+            Me.IsGuard = isGuard
+            If Not isGuard Then Answerers += 1
             Poll.Start()
         End Sub
 
         Private Sub Poll_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Poll.Tick
+            If IsGuard AndAlso Answerers > 0 Then Return
             For Each dialog As Form In Application.OpenForms.Cast(Of Form).ToArray
                 If dialog.Modal AndAlso dialog.Visible Then
                     Poll.Stop()
@@ -106,6 +118,7 @@ Module Ui
         End Sub
 
         Sub Dispose() Implements IDisposable.Dispose
+            If Not IsGuard Then Answerers -= 1
             Poll.Dispose()
         End Sub
     End Class
