@@ -28,10 +28,13 @@ Module Ui
     Private Guard As Answering
 
     ''' <summary>
-    ''' The main form with its starting settings: no last.txt from an earlier test. A guard closes
+    ''' A new main form with its starting settings: no form or last.txt from an earlier test. A guard closes
     ''' each dialog that the test doesn't answer, so a broken job fails instead of waiting.
     ''' </summary>
     Function StartForm() As Frm_ScripGPIB
+        For Each left As Form In Application.OpenForms.Cast(Of Form).ToArray
+            left.Dispose()
+        Next
         IO.File.Delete("last.txt")
         If Guard IsNot Nothing Then Guard.Dispose()
         Guard = New Answering(isGuard:=True)
