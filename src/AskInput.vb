@@ -8,6 +8,7 @@ Public Class AskInput
     Function AskQuestion(ByVal question As String) As String
         lbl_Question.Text = question
         tb_Answer.Text = ""
+        tb_Answer.Select()
         If Me.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Return tb_Answer.Text
         End If

@@ -842,7 +842,7 @@ Partial Public Class Frm_ScripGPIB
         tb_Script.ScrollToCaret()
 
         If truebp = True Then
-            tb_Output.Text = tb_Output.Text + vbNewLine + "*** BREAKPOINT Line " + g_CurrentRow.ToString + vbNewLine
+            tb_Output.Text = tb_Output.Text + vbNewLine + "*** BREAKPOINT Line " + (g_CurrentRow + 1).ToString + vbNewLine
             scrollLogEnd()
         End If
         g_CurrentStepRow = g_CurrentRow

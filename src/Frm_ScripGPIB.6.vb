@@ -760,15 +760,15 @@ Partial Public Class Frm_ScripGPIB
 
         ' The first Step click prepares the run: it clears variables, splits the script and sets
         ' the timeout. Later clicks only execute the next row while g_ScriptRun is True.
+        ' g_Stepp stays True until Continue or Run, so StopTimer and StartTimer leave tmr_Run
+        ' alone, also when Step follows Pause or a breakpoint in a run started with Run.
+        g_Stepp = True
         If (Not g_ScriptRun) Then
             ' First time init.
 
             If (tb_Script.Text.Length < 1) Then Exit Sub
 
-            ' g_Stepp stays True for the whole stepped run, so StopTimer and StartTimer leave
-            ' tmr_Run alone.
             g_Stop = False
-            g_Stepp = True
             g_Pause = False
             g_CurrentRow = 0
             g_LoopRow = -1

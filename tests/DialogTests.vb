@@ -11,17 +11,20 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Sub AskStoresTheTypedAnswer()
+    Sub AskStoresTheTypedAnswerWithTheFocusInTheBox()
         Dim form As Frm_ScripGPIB = StartForm()
+        Dim focused As New List(Of Boolean)
         Using dialogs As New Answering(Sub(dialog)
                                            Dim ask As AskInput = dialog
-                                           Assert.Equal("Name?", ask.lbl_Question.Text)
-                                           ask.tb_Answer.Text = "Ann"
-                                           ask.btn_OK.PerformClick()
+                                           focused.Add(ask.tb_Answer.Focused)
+                                           ask.tb_Answer.Text = If(ask.lbl_Question.Text = "Name?", "Ann", "Oslo")
+                                           ' Return (a WM_KEYDOWN of Enter) in the answer box, as the user answers.
+                                           ask.tb_Answer.PreProcessMessage(Message.Create(ask.tb_Answer.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero))
                                        End Sub)
-            RunScript(form, "ASK N ""Name?""")
+            RunScript(form, "ASK N ""Name?""", "ASK T ""Town?""")
         End Using
-        Assert.Equal("Ann", form.Op_Get("N"))
+        Assert.Equal({"Ann", "Oslo"}, {form.Op_Get("N"), form.Op_Get("T")})
+        Assert.Equal({True, True}, focused)
         form.Close()
     End Sub
 

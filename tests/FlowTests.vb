@@ -49,15 +49,18 @@ Public Class FlowTests
     <Fact>
     Sub ABreakpointWaitsForStepAndContinue()
         Dim form As Frm_ScripGPIB = StartForm()
-        form.tb_Script.Lines = {"SET X 1", "*B", "SET X 2", "*B", "SET X 3"}
+        form.tb_Script.Lines = {"SET X 1", "*B", "SET X 2", "SET X 3"}
         form.btn_Run.PerformClick()
         WaitFor(Function() form.btn_Cont.Enabled)
         Assert.Equal("1", form.Op_Get("X"))
         Assert.Contains("-> *B", form.tb_Script.Text)
-        ' Step runs the next row, and the run goes on to the next breakpoint.
+        Assert.Contains("*** BREAKPOINT Line 2", form.tb_Output.Text)
+        ' Step runs the next row and the run holds there.
         form.btn_Step.PerformClick()
+        Pump()
         Assert.Equal("2", form.Op_Get("X"))
-        WaitFor(Function() form.tb_Script.Lines(3) = "-> *B")
+        Assert.Equal("-> SET X 2", form.tb_Script.Lines(2))
+        Assert.False(form.btn_Run.Enabled)
         form.ContinueToolStripMenuItem.PerformClick()
         WaitFor(Function() form.btn_Run.Enabled)
         Assert.Equal("3", form.Op_Get("X"))
@@ -79,19 +82,20 @@ Public Class FlowTests
     End Sub
 
     <Fact>
-    Sub PauseHoldsTheRunAndStopEndsIt()
+    Sub PauseAndStepHoldTheRunAndStopEndsIt()
         Dim form As Frm_ScripGPIB = StartForm()
         form.tb_Script.Lines = {"LOOP I 100000", "NEXT"}
         form.btn_Run.PerformClick()
         WaitFor(Function() form.Op_Get("I") <> "")
         form.PauseToolStripMenuItem.PerformClick()
         Dim held As String = form.Op_Get("I")
-        For i As Integer = 1 To 20
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Next
+        Pump()
         Assert.Equal(held, form.Op_Get("I"))
         Assert.True(form.btn_Cont.Enabled)
+        form.btn_Step.PerformClick()
+        held = form.Op_Get("I")
+        Pump()
+        Assert.Equal(held, form.Op_Get("I"))
         form.btn_Stop.PerformClick()
         Assert.True(form.btn_Run.Enabled)
         Assert.False(form.btn_Pause.Enabled)

@@ -50,6 +50,14 @@ Module Ui
         End While
     End Sub
 
+    ''' <summary>Lets the form's timers run for a while.</summary>
+    Sub Pump()
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Next
+    End Sub
+
     ''' <summary>Puts the script into the script box, clicks Run and waits for the run to end.</summary>
     Sub RunScript(ByVal form As Frm_ScripGPIB, ByVal ParamArray lines() As String)
         form.tb_Script.Lines = lines
