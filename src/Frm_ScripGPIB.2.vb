@@ -30,7 +30,18 @@ Partial Public Class Frm_ScripGPIB
             End If
             ' Puts the converted script back into the editor once the run is over.
             tb_Script.Lines = g_ScriptArray
-            g_Restore()
+            btn_Run.Enabled = True
+            btn_Pause.Enabled = False
+            btn_Cont.Enabled = False
+            btn_Step.Enabled = True
+            btn_Stop.Enabled = False
+            tb_Speed.Enabled = True
+            cb_NoScript.Enabled = True
+            RunToolStripMenuItem.Enabled = True
+            PauseToolStripMenuItem.Enabled = False
+            ContinueToolStripMenuItem.Enabled = False
+            StepToolStripMenuItem.Enabled = True
+            StopToolStripMenuItem.Enabled = False
             tmr_Run.Stop()
             tmr_Wait.Stop()
             g_ScriptRun = False
@@ -60,7 +71,18 @@ Partial Public Class Frm_ScripGPIB
                 'empty the buffer so you can see the full script
                 scrollLogEnd()
             End If
-            g_Restore()
+            btn_Run.Enabled = True
+            btn_Pause.Enabled = False
+            btn_Cont.Enabled = False
+            btn_Step.Enabled = True
+            btn_Stop.Enabled = False
+            tb_Speed.Enabled = True
+            cb_NoScript.Enabled = True
+            RunToolStripMenuItem.Enabled = True
+            PauseToolStripMenuItem.Enabled = False
+            ContinueToolStripMenuItem.Enabled = False
+            StepToolStripMenuItem.Enabled = True
+            StopToolStripMenuItem.Enabled = False
             ' Stopping the timer here keeps the next tick from running a row past the end.
             tmr_Run.Stop()
             g_ScriptRun = False

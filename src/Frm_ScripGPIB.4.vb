@@ -134,8 +134,8 @@ Partial Public Class Frm_ScripGPIB
     End Sub
 
     ''' <summary>
-    ''' Puts the run controls back to their idle state: at the end of a run, on Stop, and after an
-    ''' error has halted the script, so a new run can start also when Op_Stop was not called.
+    ''' Puts the run controls back to their idle state after an error has halted the script, so a
+    ''' new run can start also when Execution logging is off and Op_Stop was not called.
     ''' </summary>
     Private Sub g_Restore()
         btn_Run.Enabled = True

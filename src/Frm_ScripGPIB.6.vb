@@ -853,7 +853,18 @@ Partial Public Class Frm_ScripGPIB
                 tb_Output.Text = tb_Output.Text + " *** EXECUTION END *** " + ControlChars.NewLine
                 scrollLogEnd()
             End If
-            g_Restore()
+            btn_Run.Enabled = True
+            btn_Pause.Enabled = False
+            btn_Cont.Enabled = False
+            btn_Step.Enabled = True
+            btn_Stop.Enabled = False
+            tb_Speed.Enabled = True
+            cb_NoScript.Enabled = True
+            RunToolStripMenuItem.Enabled = True
+            PauseToolStripMenuItem.Enabled = False
+            ContinueToolStripMenuItem.Enabled = False
+            StepToolStripMenuItem.Enabled = True
+            StopToolStripMenuItem.Enabled = False
             tmr_Run.Stop()
             tmr_Wait.Stop()
             g_ScriptRun = False

@@ -395,7 +395,19 @@ Partial Public Class Frm_ScripGPIB
             scrollLogEnd()
         End If
 
-        g_Restore()
+        btn_Run.Enabled = True
+        btn_Pause.Enabled = False
+        btn_Cont.Enabled = False
+        btn_Step.Enabled = True
+        btn_Stop.Enabled = False
+        tb_Speed.Enabled = True
+        cb_NoScript.Enabled = True
+
+        RunToolStripMenuItem.Enabled = True
+        PauseToolStripMenuItem.Enabled = False
+        ContinueToolStripMenuItem.Enabled = False
+        StepToolStripMenuItem.Enabled = True
+        StopToolStripMenuItem.Enabled = False
 
         ' Both timers stop before g_ScriptRun is cleared, so no tick can start another row while
         ' the run is being shut down.
