@@ -55,8 +55,9 @@ Public Class Dispbinary
         If saveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
             Dim fn As String = saveFileDialog1.FileName()
-            Dim sw As New StreamWriter(fn, False)
-            sw.WriteLine(dbBuffer)
+            ' Each character goes back to the byte that the read made it from, with no line break.
+            Dim sw As New BinaryWriter(File.Create(fn))
+            sw.Write(Array.ConvertAll(dbBuffer.ToCharArray(), Function(c) CByte(Asc(c))))
             sw.Close()
         End If
 
@@ -75,7 +76,6 @@ Public Class Dispbinary
         If saveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
             Dim fn As String = saveFileDialog1.FileName()
-            Dim sw As New StreamWriter(fn, False)
 
             ' A size of exactly "16" picks words. Anything else, including Nothing, picks bytes.
             If dbBufferSize = "16" Then
@@ -83,6 +83,7 @@ Public Class Dispbinary
             Else
                 tsvBuffer = BinaryToByte(dbBuffer, False)
             End If
+            Dim sw As New StreamWriter(fn, False)
             sw.WriteLine(tsvBuffer)
             sw.Close()
         End If
@@ -101,13 +102,13 @@ Public Class Dispbinary
         If saveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
             Dim fn As String = saveFileDialog1.FileName()
-            Dim sw As New StreamWriter(fn, False)
 
             If dbBufferSize = "16" Then
                 csvBuffer = BinaryToWords(dbBuffer, True)
             Else
                 csvBuffer = BinaryToByte(dbBuffer, True)
             End If
+            Dim sw As New StreamWriter(fn, False)
 
             sw.WriteLine(csvBuffer)
             sw.Close()
@@ -125,15 +126,14 @@ Public Class Dispbinary
         Dim iteratorInt As Integer
         Dim returnStr As String = ""
 
-        ' The character code of the first character, minus 27, is the number of length digits. For
-        ' example, code 29 gives 2 digits at positions 3-4, and the data starts at position 5.
-        LenLength = Asc(Mid(bufferstr, 1, 1)) - 27
-        ' This is outside the Try, so a count above 32767 or non-numeric digits throw to the
-        ' caller instead of returning "".
-        bufferLength = Convert.ToInt16(Mid(bufferstr, 3, LenLength))
+        ' The digit after the '#' is the number of length digits. For example, "#211" gives 2
+        ' digits at positions 3-4, and the data starts at position 5.
+        LenLength = Asc(Mid(bufferstr, 2, 1)) - AscW("0")
+        ' This is outside the Try, so non-numeric digits throw to the caller instead of returning "".
+        bufferLength = Convert.ToInt32(Mid(bufferstr, 3, LenLength))
         bufferstr = Mid(bufferstr, LenLength + 3)
-        ' The Double limit is rounded to Integer when the loop starts, so 5 bytes gives 2 words.
-        For iteratorInt = 1 To (bufferLength / 2)
+        ' Whole words only, so 5 bytes gives 2 words and the last byte is left out.
+        For iteratorInt = 1 To (bufferLength \ 2)
             Try
                 If commaOrtab Then
                     returnStr = returnStr + (Asc(Strings.Left(bufferstr, 1)) + Asc(Mid(bufferstr, 2, 1)) * 256).ToString() + " , "
@@ -149,9 +149,9 @@ Public Class Dispbinary
         Next iteratorInt
         ' Removes the last separator: 3 characters for " , " and 1 for a tab.
         If commaOrtab Then
-            returnStr = Strings.Left(returnStr, (returnStr.Length - 3))
+            returnStr = Strings.Left(returnStr, Math.Max(returnStr.Length - 3, 0))
         Else
-            returnStr = Strings.Left(returnStr, (returnStr.Length - 1))
+            returnStr = Strings.Left(returnStr, Math.Max(returnStr.Length - 1, 0))
         End If
 
         Return returnStr
@@ -167,8 +167,8 @@ Public Class Dispbinary
         Dim iteratorInt As Integer
         Dim returnStr As String = ""
 
-        LenLength = Asc(Mid(bufferstr, 1, 1)) - 27
-        bufferLength = Convert.ToInt16(Mid(bufferstr, 3, LenLength))
+        LenLength = Asc(Mid(bufferstr, 2, 1)) - AscW("0")
+        bufferLength = Convert.ToInt32(Mid(bufferstr, 3, LenLength))
 
         bufferstr = Mid(bufferstr, LenLength + 3)
 
@@ -186,9 +186,9 @@ Public Class Dispbinary
             End Try
         Next iteratorInt
         If commaOrtab Then
-            returnStr = Strings.Left(returnStr, (returnStr.Length - 3))
+            returnStr = Strings.Left(returnStr, Math.Max(returnStr.Length - 3, 0))
         Else
-            returnStr = Strings.Left(returnStr, (returnStr.Length - 1))
+            returnStr = Strings.Left(returnStr, Math.Max(returnStr.Length - 1, 0))
         End If
 
         Return returnStr
@@ -231,6 +231,7 @@ Public Class Dispbinary
                 PrintBuffer = tb_Message.Text
                 DocToPrint.Print()
             Catch ex As Exception
+                MessageBox.Show("Cannot print. Original error: " & ex.Message)
             End Try
 
         End If

@@ -188,8 +188,8 @@ Partial Public Class Frm_ScripGPIB
             'reading binary
             If dispstr.Length > 2 And Microsoft.VisualBasic.Left(dispstr, 1) = "#" Then
                 'read number of bytes from header.
-                Dim headerl As Integer = Asc(Mid(dispstr, 1, 1)) - 27
-                Dim numbytes As Int16 = Convert.ToInt16(getNumber(Mid(dispstr, 3, headerl)))
+                Dim headerl As Integer = Asc(Mid(dispstr, 2, 1)) - AscW("0")
+                Dim numbytes As Integer = Convert.ToInt32(getNumber(Mid(dispstr, 3, headerl)))
                 Headstr += Microsoft.VisualBasic.Left(dispstr, headerl + 2)
                 Headstr += vbCrLf & vbCrLf & "Number of bytes: " + numbytes.ToString
                 'header worst block byte by byte
@@ -226,8 +226,8 @@ Partial Public Class Frm_ScripGPIB
         Dim bytestr As String = ""
         Dim i As Integer
 
-        ihead = Asc(Mid(bufferstr, 1, 1)) - 27
-        Dim numbytes As Int16 = Convert.ToInt16(Mid(bufferstr, 3, ihead))
+        ihead = Asc(Mid(bufferstr, 2, 1)) - AscW("0")
+        Dim numbytes As Integer = Convert.ToInt32(Mid(bufferstr, 3, ihead))
         bufferstr = Mid(bufferstr, ihead + 3)
         For i = 1 To numbytes
             Try
@@ -244,9 +244,9 @@ Partial Public Class Frm_ScripGPIB
         Next i
         'clean up last comma
         If commaOrtab Then
-            bytestr = Microsoft.VisualBasic.Left(bytestr, bytestr.Length - 3)
+            bytestr = Microsoft.VisualBasic.Left(bytestr, Math.Max(bytestr.Length - 3, 0))
         Else
-            bytestr = Microsoft.VisualBasic.Left(bytestr, bytestr.Length - 1)
+            bytestr = Microsoft.VisualBasic.Left(bytestr, Math.Max(bytestr.Length - 1, 0))
         End If
         Return bytestr
     End Function
@@ -255,17 +255,17 @@ Partial Public Class Frm_ScripGPIB
         Dim dispstr As String
         Dim wordstr As String = "Words:"
         Dim Headstr = "Header: "
-        Dim numbytes As Int16
+        Dim numbytes As Integer
         StopTimer()
         If Trim(arg).Length > 2 Then
             'make the argument string
             dispstr = MakeArgument(arg)
             'reading binary
             If dispstr.Length > 2 And Microsoft.VisualBasic.Left(dispstr, 1) = "#" Then
-                Dim headerl As Integer = Asc(Mid(dispstr, 1, 1)) - 27
-                numbytes = Convert.ToInt16(getNumber(Mid(dispstr, 3, headerl)))
+                Dim headerl As Integer = Asc(Mid(dispstr, 2, 1)) - AscW("0")
+                numbytes = Convert.ToInt32(getNumber(Mid(dispstr, 3, headerl)))
                 Headstr += Microsoft.VisualBasic.Left(dispstr, headerl + 2)
-                Headstr += vbCrLf & vbCrLf + "Number of words: " + (numbytes / 2).ToString
+                Headstr += vbCrLf & vbCrLf + "Number of words: " + (numbytes \ 2).ToString
                 wordstr = BinaryToWords(dispstr, True)
                 If wordstr.Length = 0 Then
                     Dispbinary.DispMessage("Read buffer to smal", False, "16", dispstr)
@@ -288,18 +288,18 @@ Partial Public Class Frm_ScripGPIB
 
     ''' <summary>
     ''' Reads pairs of characters with the low byte first. Example: 0x34 followed by 0x12 gives 4660
-    ''' (0x1234). The word count is half the byte count given in the header.
+    ''' (0x1234). The word count is half the byte count given in the header, without an odd last byte.
     ''' </summary>
     Public Function BinaryToWords(bufferstr As String, ByRef commaOrtab As Boolean) As String
         Dim ihead As Integer
         Dim bytestr As String = ""
         Dim i As Integer
-        Dim numbytes As Int16
+        Dim numbytes As Integer
 
-        ihead = Asc(Mid(bufferstr, 1, 1)) - 27
-        numbytes = Convert.ToInt16(Mid(bufferstr, 3, ihead))
+        ihead = Asc(Mid(bufferstr, 2, 1)) - AscW("0")
+        numbytes = Convert.ToInt32(Mid(bufferstr, 3, ihead))
         bufferstr = Mid(bufferstr, ihead + 3)
-        For i = 1 To numbytes / 2
+        For i = 1 To numbytes \ 2
             Try
                 If commaOrtab Then
                     bytestr = bytestr + (Asc(Microsoft.VisualBasic.Left(bufferstr, 1)) + Asc(Mid(bufferstr, 2, 1)) * 256).ToString + " , "
@@ -314,9 +314,9 @@ Partial Public Class Frm_ScripGPIB
         Next i
         'clean up last comma
         If commaOrtab Then
-            bytestr = Microsoft.VisualBasic.Left(bytestr, bytestr.Length - 3)
+            bytestr = Microsoft.VisualBasic.Left(bytestr, Math.Max(bytestr.Length - 3, 0))
         Else
-            bytestr = Microsoft.VisualBasic.Left(bytestr, bytestr.Length - 1)
+            bytestr = Microsoft.VisualBasic.Left(bytestr, Math.Max(bytestr.Length - 1, 0))
         End If
         Return bytestr
     End Function
@@ -777,7 +777,8 @@ Partial Public Class Frm_ScripGPIB
             arg = "1000"
         End If
         Try
-            tmr_Wait.Interval = getNumberInt32(arg)
+            ' The timer takes no interval below 1 ms, so 0 and less wait 1 ms, as Run does with speed.
+            tmr_Wait.Interval = Math.Max(getNumberInt32(arg), 1)
         Catch ex As FormatException
             ErrorDisplay("Argument or variable is not a Number")
             Exit Sub

@@ -175,6 +175,7 @@ Partial Public Class Frm_ScripGPIB
             ' ReDim without Preserve drops all earlier values. VB gives the array g_StatSize + 1
             ' elements, with indexes 0 to g_StatSize.
             ReDim g_StatBuffer(g_StatSize)
+            g_StatIndex = 0
 
         Catch ex As FormatException
             ErrorDisplay("Argument or variable is not a Number")
@@ -586,11 +587,15 @@ Partial Public Class Frm_ScripGPIB
         End If
 
         ' The header is '#', then one digit saying how many digits follow, then those digits as
-        ' the byte count. "#3100..." means 3 count digits and 100 data bytes. The count is read as
-        ' Int16, so it must be at most 32767.
+        ' the byte count. "#3100..." means 3 count digits and 100 data bytes.
         If (Strings.Left(l_buffer, 1) = "#") Then
-            l_startByte = Asc(Mid(l_buffer, 2, 1)) - AscW("0")
-            l_numBytes = Convert.ToInt16(Mid(l_buffer, 3, l_startByte))
+            Try
+                l_startByte = Asc(Mid(l_buffer, 2, 1)) - AscW("0")
+                l_numBytes = Convert.ToInt32(Mid(l_buffer, 3, l_startByte))
+            Catch ex As Exception
+                ErrorDisplay("Not a binary buffer")
+                Exit Sub
+            End Try
         Else
             ErrorDisplay("Not a binary buffer")
             StartTimer()
@@ -644,10 +649,14 @@ Partial Public Class Frm_ScripGPIB
         End If
 
         If (Strings.Left(l_buffer, 1) = "#") Then
-            l_startByte = Asc(Mid(l_buffer, 2, 1)) - AscW("0")
-            ' VB's / gives a Double, which is rounded to Integer with banker's rounding, so an odd
-            ' byte count lands on the even neighbour: 7 bytes gives 4 words, 5 bytes gives 2.
-            l_numWords = Convert.ToInt16(Mid(l_buffer, 3, l_startByte)) / 2
+            Try
+                l_startByte = Asc(Mid(l_buffer, 2, 1)) - AscW("0")
+                ' Whole words only: 7 bytes gives 3 words, 5 bytes gives 2.
+                l_numWords = Convert.ToInt32(Mid(l_buffer, 3, l_startByte)) \ 2
+            Catch ex As Exception
+                ErrorDisplay("Not a binary buffer")
+                Exit Sub
+            End Try
         Else
             ErrorDisplay("Not a binary buffer")
             StartTimer()
@@ -694,8 +703,13 @@ Partial Public Class Frm_ScripGPIB
         End If
 
         If (Strings.Left(l_block, 1) = "#") Then
-            l_startByte = Asc(Mid(l_block, 2, 1)) - AscW("0")
-            l_numBytes = Convert.ToInt16(Mid(l_block, 3, l_startByte))
+            Try
+                l_startByte = Asc(Mid(l_block, 2, 1)) - AscW("0")
+                l_numBytes = Convert.ToInt32(Mid(l_block, 3, l_startByte))
+            Catch ex As Exception
+                ErrorDisplay("Not a binary buffer")
+                Exit Sub
+            End Try
         Else
             ErrorDisplay("Not a binary buffer")
             Exit Sub
@@ -798,10 +812,10 @@ Partial Public Class Frm_ScripGPIB
                     My.Computer.FileSystem.WriteAllText(l_filename, l_str, False)
 
                 End If
-            ' WriteAllText encodes the string as UTF-8, so characters above 127 take more than one
-            ' byte on disk. False overwrites any existing file.
+            ' Each character goes back to the byte that the read made it from. False overwrites any
+            ' existing file.
             Case "BIN"
-                My.Computer.FileSystem.WriteAllText(l_filename, l_str, False)
+                My.Computer.FileSystem.WriteAllBytes(l_filename, Array.ConvertAll(l_str.ToCharArray(), Function(c) CByte(Asc(c))), False)
             Case Else
                 ErrorDisplay("Unknow filetype")
         End Select

@@ -591,10 +591,11 @@ Partial Public Class Frm_ScripGPIB
         dlg.RestoreDirectory = True
 
         If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Dim reader As StreamReader = Nothing
             Try
                 Dim readfilename As String = dlg.FileName
                 g_Filename = dlg.FileName
-                Dim reader As New StreamReader(readfilename)
+                reader = New StreamReader(readfilename)
 
                 tb_Script.Text = reader.ReadToEnd
                 g_saved = True
@@ -604,8 +605,8 @@ Partial Public Class Frm_ScripGPIB
             Catch excp As Exception
                 MessageBox.Show("Cannot read file from disk. Original error: " & excp.Message)
             Finally
-                If (Not (sw Is Nothing)) Then
-                    sw.Close()
+                If (Not (reader Is Nothing)) Then
+                    reader.Close()
                 End If
             End Try
         End If
@@ -641,6 +642,7 @@ Partial Public Class Frm_ScripGPIB
         ' The whole text is drawn from one origin on a single page. HasMorePages is never set, so
         ' lines below the page edge are not printed.
         e.Graphics.DrawString(tb_Script.Text, font0, Brushes.Black, 10, 10)
+        font0.Dispose()
     End Sub
 
     Private Sub PrintLoggToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintLoggToolStripMenuItem.Click
@@ -659,6 +661,7 @@ Partial Public Class Frm_ScripGPIB
 
         ' Uses the same single-page drawing as the script.
         e.Graphics.DrawString(tb_Output.Text, font0, Brushes.Black, 10, 10)
+        font0.Dispose()
     End Sub
 
     Private Sub SaveLoggAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveLoggAsToolStripMenuItem.Click
@@ -803,7 +806,7 @@ Partial Public Class Frm_ScripGPIB
             PauseToolStripMenuItem.Enabled = True
             ContinueToolStripMenuItem.Enabled = False
             StepToolStripMenuItem.Enabled = False
-            StopToolStripMenuItem.Enabled = False
+            StopToolStripMenuItem.Enabled = True
 
             ' Must run before the marker is drawn, because g_ScriptArray holds the clean lines
             ' used to restore the editor text.

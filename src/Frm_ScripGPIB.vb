@@ -154,7 +154,7 @@ Partial Public Class Frm_ScripGPIB
             PauseToolStripMenuItem.Enabled = True
             ContinueToolStripMenuItem.Enabled = False
             StepToolStripMenuItem.Enabled = False
-            StopToolStripMenuItem.Enabled = False
+            StopToolStripMenuItem.Enabled = True
             ConvertScript()
             SetTimeOut()
             ' Val returns 0 for text that is not a number, and Timer.Interval rejects values below
@@ -217,7 +217,7 @@ Partial Public Class Frm_ScripGPIB
         PauseToolStripMenuItem.Enabled = True
         ContinueToolStripMenuItem.Enabled = False
         StepToolStripMenuItem.Enabled = False
-        StopToolStripMenuItem.Enabled = False
+        StopToolStripMenuItem.Enabled = True
         SetTimeOut()
         Dim c As Integer = CInt(Val(tb_Speed.Text))
         If c <= 0 Then

@@ -370,6 +370,7 @@ Partial Public Class Frm_ScripGPIB
 
         ' A zero offset returns without moving the row.
         If offset = 0 Then
+            StartTimer()
             Exit Sub
         ElseIf offset < 0 Then
             offset -= 1
@@ -451,7 +452,8 @@ Partial Public Class Frm_ScripGPIB
             Exit Sub
         End Try
 
-        tmr_Run.Interval = value
+        ' Timer.Interval rejects 0, so 0 is raised to 1 ms, as Run does.
+        tmr_Run.Interval = Math.Max(value, 1)
         ' The box shows the resolved argument text, not the rounded interval.
         tb_Speed.Text = arg
 
@@ -705,7 +707,12 @@ Partial Public Class Frm_ScripGPIB
         End If
         ' The value is parsed before the capacity check, so a bad number fails first even when the
         ' buffer is full.
-        value = getNumber(arg)
+        Try
+            value = getNumber(arg)
+        Catch ex As FormatException
+            ErrorDisplay("Argument or variable is not a Number")
+            Exit Sub
+        End Try
         ' When g_StatIndex reaches g_StatSize, further values are refused and the timer stays
         ' stopped.
         If g_StatIndex = g_StatSize Then

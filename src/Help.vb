@@ -2,9 +2,8 @@ Public Class Help
     Inherits System.Windows.Forms.Form
 
     Private Sub Help_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
-        ' A relative path is resolved against the current working directory, not the program
-        ' folder.
-        Dim FilePath As String = "ScripVISA-Help.rtf"
+        ' The help file ships in the program folder, whatever the working directory.
+        Dim FilePath As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Help).Assembly.Location), "ScripVISA-Help.rtf")
         Try
 
             rtb_Help.LoadFile(FilePath, RichTextBoxStreamType.RichText)

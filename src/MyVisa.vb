@@ -7,11 +7,11 @@ Module myvisa
     ''' </summary>
     Public g_VisaError As Integer
     Public g_VisaErrorStr As String
+    ' The resource manager of the open session, closed with it by Mv_CloseVisa.
+    Private resourcemanager As Integer = 0
 
     Public Function Mv_OpenVisa(ByVal visaadr As String, ByRef session As Integer, ByRef exclusiveLock As Boolean) As Boolean
-        Dim resourcemanager As Integer = 0
         g_VisaError = visa32.viOpenDefaultRM(resourcemanager)
-        g_VisaError = visa32.viOpenDefaultRM(session)
         If g_VisaError < 0 Then
             GetErrorDesc(resourcemanager)
             Return (False)
@@ -25,6 +25,7 @@ Module myvisa
 
             If g_VisaError < 0 Then
                 GetErrorDesc(resourcemanager)
+                visa32.viClose(resourcemanager)
                 ' A zeroed session is skipped by Mv_CloseVisa, which only closes positive handles.
                 session = 0
                 Return (False)
@@ -35,6 +36,7 @@ Module myvisa
     Public Sub Mv_CloseVisa(ByVal session As Integer)
         If session > 0 Then
             visa32.viClose(session)
+            visa32.viClose(resourcemanager)
         End If
     End Sub
     Public Sub Mv_SendVISA(ByVal command As String, ByVal session As Integer)
@@ -73,8 +75,10 @@ Module myvisa
     End Function
 
     Public Sub Mv_DevClr(ByVal session As Integer)
-        ' The status is not stored, so Mv_CheckVisaStatus still shows the previous call.
-        visa32.viClear(session)
+        g_VisaError = visa32.viClear(session)
+        If g_VisaError < 0 Then
+            GetErrorDesc(session)
+        End If
     End Sub
     Public Function Mv_CheckVisaStatus() As Integer
         Return g_VisaError

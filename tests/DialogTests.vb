@@ -51,7 +51,14 @@ Public Class DialogTests
                                            WaitFor(Function() helpForm.rtb_Help.Text.Contains("Script commands") Or helpForm.rtb_Help.Text.Contains("missinng"))
                                            shown = helpForm.rtb_Help.Text
                                        End Sub)
-            form.ViewHelpToolStripMenuItem.PerformClick()
+            ' Started from another folder, as from a shortcut.
+            Dim folder As String = Environment.CurrentDirectory
+            Environment.CurrentDirectory = IO.Path.GetTempPath()
+            Try
+                form.ViewHelpToolStripMenuItem.PerformClick()
+            Finally
+                Environment.CurrentDirectory = folder
+            End Try
         End Using
         Assert.Contains("SET var text... - set a variable", shown)
         form.Close()

@@ -43,6 +43,10 @@ Public Class FlowTests
         Assert.True(clock.ElapsedMilliseconds >= 300)
         Assert.Equal("5", form.tb_Speed.Text)
         Assert.Equal(5, form.tmr_Run.Interval)
+        ' No wait and the shortest interval, as Run takes a speed of 0.
+        RunScript(form, "WAIT 0", "SPEED 0", "SET X 1")
+        Assert.Equal("1", form.Op_Get("X"))
+        Assert.Equal(1, form.tmr_Run.Interval)
         form.Close()
     End Sub
 

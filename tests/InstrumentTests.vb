@@ -40,6 +40,7 @@ Public Class InstrumentTests
     Sub AWrongAddressFailsToConnect()
         Dim form As Frm_ScripGPIB = StartForm()
         form.cb_VisaAdr.Text = "GPIB0::12"
+        Dim open As Integer = OpenSessions()
         Using dialogs As New Answering
             form.btn_Connect.PerformClick()
             WaitFor(Function() dialogs.Seen.Count = 1)
@@ -47,6 +48,7 @@ Public Class InstrumentTests
         End Using
         Assert.Equal("Connect", form.btn_Connect.Text)
         Assert.False(form.btn_DeviceClear.Enabled)
+        Assert.Equal(open, OpenSessions())
         form.Close()
     End Sub
 
@@ -55,6 +57,7 @@ Public Class InstrumentTests
         Dim form As Frm_ScripGPIB = StartForm()
         form.cb_GPIBWite.Checked = True
         form.cb_VisaAdr.Text = "GPIB0::7::INSTR"
+        Dim open As Integer = OpenSessions()
         form.btn_Connect.PerformClick()
         Assert.Equal("Disconnect", form.btn_Connect.Text)
         Assert.True(form.btn_DeviceClear.Enabled)
@@ -68,6 +71,8 @@ Public Class InstrumentTests
         form.btn_Connect.PerformClick()
         Assert.Equal("Connect", form.btn_Connect.Text)
         Assert.False(form.btn_DeviceClear.Enabled)
+        ' Disconnect leaves no VISA session open, the resource manager's included.
+        Assert.Equal(open, OpenSessions())
         Using dialogs As New Answering
             RunScript(form, "OUT ""a""")
             Assert.Equal({"Error on Row: 1" & vbCrLf & vbCrLf & "No instrument connected"}, dialogs.Seen)
@@ -89,5 +94,10 @@ Public Class InstrumentTests
         Assert.Equal("True", form.Op_Get("T"))
         form.Close()
     End Sub
+
+    ''' <summary>The sessions that the VISA stand-in holds open, resource managers among them.</summary>
+    Private Function OpenSessions() As Integer
+        Return CType(GetType(visa32).GetField("Sessions", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), ICollection).Count
+    End Function
 
 End Class

@@ -29,6 +29,9 @@ Public Class SlipTests
         Assert.Equal("5", form.Op_Get("N"))
         Assert.Equal("2", form.Op_Get("W"))
         Assert.Equal("1", form.Op_Get("Z"))
+        ' A count may pass 32767.
+        RunScript(form, "SET L ""#540000ab""", "#BYTES N L", "#WORDS W L")
+        Assert.Equal({"40000", "20000"}, {"N", "W"}.Select(Function(name) form.Op_Get(name)))
         form.Close()
     End Sub
 
@@ -57,7 +60,9 @@ Public Class SlipTests
         Using dialogs As New Answering
             RunScript(form, "WAIT abc")
             RunScript(form, "BUFFSIZE x")
-            Assert.Equal({"Error on Row: 1" & vbCrLf & vbCrLf & "Argument or variable is not a Number", "Error on Row: 1" & vbCrLf & vbCrLf & "Argument or variable is not a Number"}, dialogs.Seen)
+            RunScript(form, "STATINIT", "STAT+ x")
+            Assert.Equal({"Error on Row: 1" & vbCrLf & vbCrLf & "Argument or variable is not a Number", "Error on Row: 1" & vbCrLf & vbCrLf & "Argument or variable is not a Number",
+                          "Error on Row: 2" & vbCrLf & vbCrLf & "Argument or variable is not a Number"}, dialogs.Seen)
         End Using
         form.Close()
     End Sub

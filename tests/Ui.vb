@@ -111,21 +111,21 @@ Module Ui
 
         Private Sub Poll_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Poll.Tick
             If IsGuard AndAlso Answerers > 0 Then Return
-            For Each dialog As Form In Application.OpenForms.Cast(Of Form).ToArray
-                If dialog.Modal AndAlso dialog.Visible Then
-                    Poll.Stop()
-                    If dialog.Controls.ContainsKey("tb_Message") Then
-                        Seen.Add(dialog.Controls("tb_Message").Text)
-                    ElseIf dialog.GetType().Name = "MessageBoxForm" Then
-                        Seen.Add(Field(dialog, "msgbox_text"))
-                    Else
-                        Seen.Add(dialog.Text)
-                    End If
-                    If Reply IsNot Nothing Then Reply(dialog)
-                    If dialog.Visible Then dialog.Close()
-                    Poll.Start()
+            ' Only the topmost dialog is answered: a dialog that another one opens stands above it.
+            Dim dialog As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(open) open.Modal AndAlso open.Visible)
+            If dialog IsNot Nothing Then
+                Poll.Stop()
+                If dialog.Controls.ContainsKey("tb_Message") Then
+                    Seen.Add(dialog.Controls("tb_Message").Text)
+                ElseIf dialog.GetType().Name = "MessageBoxForm" Then
+                    Seen.Add(Field(dialog, "msgbox_text"))
+                Else
+                    Seen.Add(dialog.Text)
                 End If
-            Next
+                If Reply IsNot Nothing Then Reply(dialog)
+                If dialog.Visible Then dialog.Close()
+                Poll.Start()
+            End If
         End Sub
 
         Sub Dispose() Implements IDisposable.Dispose
