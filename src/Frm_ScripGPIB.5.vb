@@ -582,7 +582,6 @@ Partial Public Class Frm_ScripGPIB
             l_buffer = g_Variables(1, varIndex)
         Else
             ErrorDisplay("No binary buffer")
-            StartTimer()
             Exit Sub
         End If
 
@@ -598,7 +597,6 @@ Partial Public Class Frm_ScripGPIB
             End Try
         Else
             ErrorDisplay("Not a binary buffer")
-            StartTimer()
             Exit Sub
         End If
 
@@ -644,7 +642,6 @@ Partial Public Class Frm_ScripGPIB
             l_buffer = g_Variables(1, varIndex)
         Else
             ErrorDisplay("No binary buffer")
-            StartTimer()
             Exit Sub
         End If
 
@@ -659,7 +656,6 @@ Partial Public Class Frm_ScripGPIB
             End Try
         Else
             ErrorDisplay("Not a binary buffer")
-            StartTimer()
             Exit Sub
         End If
 

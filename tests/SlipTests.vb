@@ -32,6 +32,13 @@ Public Class SlipTests
         ' A count may pass 32767.
         RunScript(form, "SET L ""#540000ab""", "#BYTES N L", "#WORDS W L")
         Assert.Equal({"40000", "20000"}, {"N", "W"}.Select(Function(name) form.Op_Get(name)))
+        ' A value that is no block halts the run.
+        Using dialogs As New Answering
+            RunScript(form, "SET Z 1", "#WORDS W Z", "SET Y 2")
+            Pump()
+            Assert.Equal({"Error on Row: 2" & vbCrLf & vbCrLf & "Not a binary buffer"}, dialogs.Seen)
+        End Using
+        Assert.Equal("", form.Op_Get("Y"))
         form.Close()
     End Sub
 
