@@ -9,7 +9,7 @@ Public Class DispMessage
         Me.Close()
     End Sub
 
-    Sub b(ByVal message As String)
+    Sub ShowMessage(ByVal message As String)
         tb_Message.Text = message
         tb_Message.SelectionStart = message.Length
         Me.ShowDialog()

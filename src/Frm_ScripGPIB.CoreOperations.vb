@@ -165,7 +165,7 @@ Partial Public Class Frm_ScripGPIB
         StopTimer()
         If Trim(arg).Length > 0 Then
             dispstr = MakeArgument(arg)
-            DispMessage.b(dispstr)
+            DispMessage.ShowMessage(dispstr)
             If cb_TraceRow.Checked Then
                 AddTimeStamp()
                 tb_Output.Text = tb_Output.Text + " -> " & dispstr
