@@ -8,7 +8,7 @@ Partial Public Class Frm_ScripGPIB
         Dim arg As String
         Dim operand As String
         Dim result As Decimal
-        Dim phase As Integer
+        Dim varIndex As Integer
         Dim index As Integer
         Dim newvariable As Boolean
 
@@ -31,11 +31,11 @@ Partial Public Class Frm_ScripGPIB
         Try
             ' g_Variables holds names in row 0 and values in row 1, with one column per variable.
             ' g_VariableIndex is the next free column.
-            If Op_VarExist(arg, phase) Then
-                result = getNumber(g_Variables(1, phase))
+            If Op_VarExist(arg, varIndex) Then
+                result = getNumber(g_Variables(1, varIndex))
             Else
                 result = 0
-                phase = g_VariableIndex
+                varIndex = g_VariableIndex
                 g_VariableIndex += 1
                 newvariable = True
             End If
@@ -52,10 +52,10 @@ Partial Public Class Frm_ScripGPIB
             End If
 
             result *= getNumber(operand)
-            g_Variables(1, phase) = result.ToString
+            g_Variables(1, varIndex) = result.ToString
             ' The name is written only after the product is stored, and it is upper-cased so
             ' lookups match.
-            If newvariable Then g_Variables(0, phase) = arg.ToUpper
+            If newvariable Then g_Variables(0, varIndex) = arg.ToUpper
 
         Catch ex As Exception
             ErrorDisplay("Numric value required for MUL")
@@ -68,7 +68,7 @@ Partial Public Class Frm_ScripGPIB
         Dim operand As String
         Dim result As Decimal
         Dim value As Decimal
-        Dim phase As Integer
+        Dim varIndex As Integer
         Dim index As Integer
         Dim newvariable As Boolean
 
@@ -87,11 +87,11 @@ Partial Public Class Frm_ScripGPIB
         End If
 
         Try
-            If Op_VarExist(arg, phase) Then
-                result = getNumber(g_Variables(1, phase))
+            If Op_VarExist(arg, varIndex) Then
+                result = getNumber(g_Variables(1, varIndex))
             Else
                 result = 0
-                phase = g_VariableIndex
+                varIndex = g_VariableIndex
                 g_VariableIndex = g_VariableIndex + 1
                 newvariable = True
             End If
@@ -113,8 +113,8 @@ Partial Public Class Frm_ScripGPIB
             End If
             ' Decimal division keeps fractions, e.g. 10 / 4 = 2.5.
             result /= value
-            g_Variables(1, phase) = result.ToString
-            If newvariable Then g_Variables(0, phase) = arg.ToUpper
+            g_Variables(1, varIndex) = result.ToString
+            If newvariable Then g_Variables(0, varIndex) = arg.ToUpper
 
         Catch ex As Exception
             ErrorDisplay("Numric value required for DIV")
@@ -127,7 +127,7 @@ Partial Public Class Frm_ScripGPIB
         Dim operand As String
         Dim result As Decimal
         Dim value As Decimal
-        Dim phase As Integer
+        Dim varIndex As Integer
         Dim index As Integer
         Dim newvariable As Boolean
 
@@ -147,11 +147,11 @@ Partial Public Class Frm_ScripGPIB
         End If
 
         Try
-            If Op_VarExist(arg, phase) Then
-                result = getNumber(g_Variables(1, phase))
+            If Op_VarExist(arg, varIndex) Then
+                result = getNumber(g_Variables(1, varIndex))
             Else
                 result = 0
-                phase = g_VariableIndex
+                varIndex = g_VariableIndex
                 g_VariableIndex += 1
                 newvariable = True
             End If
@@ -173,8 +173,8 @@ Partial Public Class Frm_ScripGPIB
             ' Decimal Mod keeps fractions and the sign of the dividend, e.g. 7.5 Mod 2 = 1.5 and
             ' -7 Mod 3 = -1.
             result = result Mod value
-            g_Variables(1, phase) = result.ToString
-            If newvariable Then g_Variables(0, phase) = arg.ToUpper
+            g_Variables(1, varIndex) = result.ToString
+            If newvariable Then g_Variables(0, varIndex) = arg.ToUpper
 
         Catch ex As Exception
             ErrorDisplay("Numric value required for MOD")
@@ -188,7 +188,7 @@ Partial Public Class Frm_ScripGPIB
         Dim operand As String
         Dim result As Decimal
         Dim value As Decimal
-        Dim phase As Integer
+        Dim varIndex As Integer
         Dim index As Integer
         Dim newvariable As Boolean
 
@@ -208,11 +208,11 @@ Partial Public Class Frm_ScripGPIB
         End If
 
         Try
-            If Op_VarExist(arg, phase) Then
-                result = getNumber(g_Variables(1, phase))
+            If Op_VarExist(arg, varIndex) Then
+                result = getNumber(g_Variables(1, varIndex))
             Else
                 result = 0
-                phase = g_VariableIndex
+                varIndex = g_VariableIndex
                 g_VariableIndex += 1
                 newvariable = True
             End If
@@ -237,8 +237,8 @@ Partial Public Class Frm_ScripGPIB
             ' The stored variable is the divisor here, e.g. a variable of 200 and an operand of 50
             ' gives 25.
             result = (value / result) * 100
-            g_Variables(1, phase) = result.ToString
-            If newvariable Then g_Variables(0, phase) = arg.ToUpper
+            g_Variables(1, varIndex) = result.ToString
+            If newvariable Then g_Variables(0, varIndex) = arg.ToUpper
 
         Catch ex As Exception
             ErrorDisplay("Numric value required for %")
@@ -250,7 +250,7 @@ Partial Public Class Frm_ScripGPIB
     Public Sub Op_Int(ByVal argstr As String)
         Dim arg As String
         Dim result As Integer
-        Dim phase As Integer
+        Dim varIndex As Integer
 
         StopTimer()
 
@@ -262,9 +262,9 @@ Partial Public Class Frm_ScripGPIB
 
         Try
             ' An undefined variable is left alone with no message.
-            If Op_VarExist(arg, phase) Then
-                result = getNumberInt32(g_Variables(1, phase))
-                g_Variables(1, phase) = result.ToString
+            If Op_VarExist(arg, varIndex) Then
+                result = getNumberInt32(g_Variables(1, varIndex))
+                g_Variables(1, varIndex) = result.ToString
             End If
         Catch ex As FormatException
             ErrorDisplay("No numric value in variable")
@@ -276,7 +276,7 @@ Partial Public Class Frm_ScripGPIB
     Public Sub Op_rnd(ByVal argstr As String)
         Dim arg As String
         Dim randomvalue As Decimal
-        Dim phase As Integer
+        Dim varIndex As Integer
 
         StopTimer()
 
@@ -288,8 +288,8 @@ Partial Public Class Frm_ScripGPIB
 
         ' Rnd returns a Single in the range [0, 1), stored as its Decimal text.
         randomvalue = Rnd()
-        If Op_VarExist(arg, phase) Then
-            g_Variables(1, phase) = randomvalue.ToString
+        If Op_VarExist(arg, varIndex) Then
+            g_Variables(1, varIndex) = randomvalue.ToString
         Else
             g_Variables(0, g_VariableIndex) = arg.ToUpper
             g_Variables(1, g_VariableIndex) = randomvalue.ToString
@@ -316,7 +316,7 @@ Partial Public Class Frm_ScripGPIB
     Public Sub Op_Concat(ByVal argstr)
         Dim arg As String
         Dim operand As String
-        Dim phase As Integer
+        Dim varIndex As Integer
 
         StopTimer()
 
@@ -328,8 +328,8 @@ Partial Public Class Frm_ScripGPIB
 
         ' The rest of the argument string is appended as it stands.
         operand = MakeArgument(argstr)
-        If Op_VarExist(arg, phase) Then
-            g_Variables(1, phase) &= operand
+        If Op_VarExist(arg, varIndex) Then
+            g_Variables(1, varIndex) &= operand
         Else
             g_Variables(0, g_VariableIndex) = arg.ToUpper
             g_Variables(1, g_VariableIndex) = operand
@@ -341,7 +341,7 @@ Partial Public Class Frm_ScripGPIB
     Public Sub Op_Jump(ByVal argstr As String)
         Dim offset As Integer
         Dim arg As String
-        Dim phase As Integer
+        Dim varIndex As Integer
 
         StopTimer()
 
@@ -353,8 +353,8 @@ Partial Public Class Frm_ScripGPIB
         End If
 
         If arg.Length > 1 AndAlso arg(0) = "@" Then
-            If Op_VarExist(arg.Substring(1), phase) Then
-                arg = g_Variables(1, phase)
+            If Op_VarExist(arg.Substring(1), varIndex) Then
+                arg = g_Variables(1, varIndex)
             Else
                 ErrorDisplay("Variable doesn't exist")
                 Exit Sub
@@ -425,7 +425,7 @@ Partial Public Class Frm_ScripGPIB
     End Sub
     Public Sub Op_Speed(ByVal argstr)
         Dim arg As String
-        Dim phase As Integer
+        Dim varIndex As Integer
         Dim value As Integer
 
         StopTimer()
@@ -435,8 +435,8 @@ Partial Public Class Frm_ScripGPIB
         If arg.Length = 0 Then arg = "10"
 
         If arg(0) = "@" Then
-            If Op_VarExist(arg.Substring(1), phase) Then
-                arg = g_Variables(1, phase)
+            If Op_VarExist(arg.Substring(1), varIndex) Then
+                arg = g_Variables(1, varIndex)
             Else
                 ErrorDisplay("Variable doesn't exist")
                 Exit Sub
@@ -528,7 +528,7 @@ Partial Public Class Frm_ScripGPIB
     Public Sub Op_Equal(ByVal argstr As String)
         Dim arg1 As String
         Dim arg2 As String
-        Dim phase As Integer
+        Dim varIndex As Integer
 
         arg1 = Trim(GetArgument(argstr))
         If arg1.Length = 0 Then
@@ -537,7 +537,7 @@ Partial Public Class Frm_ScripGPIB
         End If
         If arg1(0) = "@" Then
             If arg1.Length > 1 Then
-                If Op_VarExist(arg1.Substring(1), phase) Then
+                If Op_VarExist(arg1.Substring(1), varIndex) Then
                     arg1 = Op_Get(arg1.Substring(1))
                 End If
             Else
@@ -551,7 +551,7 @@ Partial Public Class Frm_ScripGPIB
         End If
         If arg2(0) = "@" Then
             If arg2.Length > 1 Then
-                If Op_VarExist(arg2.Substring(1), phase) Then
+                If Op_VarExist(arg2.Substring(1), varIndex) Then
                     arg2 = Op_Get(arg2.Substring(1))
                 End If
             Else
@@ -570,7 +570,7 @@ Partial Public Class Frm_ScripGPIB
     Public Sub Op_Lessthan(ByVal argstr As String)
         Dim arg1 As String
         Dim arg2 As String
-        Dim phase As Integer
+        Dim varIndex As Integer
 
         arg1 = Trim(GetArgument(argstr))
         If arg1.Length = 0 Then
@@ -579,7 +579,7 @@ Partial Public Class Frm_ScripGPIB
         End If
         If arg1(0) = "@" Then
             If arg1.Length > 1 Then
-                If Op_VarExist(arg1.Substring(1), phase) Then
+                If Op_VarExist(arg1.Substring(1), varIndex) Then
                     arg1 = Op_Get(arg1.Substring(1))
                 End If
             Else
@@ -593,7 +593,7 @@ Partial Public Class Frm_ScripGPIB
         End If
         If arg2(0) = "@" Then
             If arg2.Length > 1 Then
-                If Op_VarExist(arg2.Substring(1), phase) Then
+                If Op_VarExist(arg2.Substring(1), varIndex) Then
                     arg2 = Op_Get(arg2.Substring(1))
                 End If
             Else
@@ -607,7 +607,7 @@ Partial Public Class Frm_ScripGPIB
     Public Sub Op_GetComp(ByVal argstr As String)
         Dim arg As String
         Dim value As String
-        Dim phase As Integer
+        Dim varIndex As Integer
 
         ' The flag is stored as the text "True" or "False", which Op_Equal can compare later.
         value = "False"
@@ -619,8 +619,8 @@ Partial Public Class Frm_ScripGPIB
 
         If g_LastComparsion Then value = "True"
         ' The name is upper-cased before lookup, matching how new names are stored.
-        If Op_VarExist(arg.ToUpper, phase) Then
-            g_Variables(1, phase) = value
+        If Op_VarExist(arg.ToUpper, varIndex) Then
+            g_Variables(1, varIndex) = value
         Else
             g_Variables(0, g_VariableIndex) = arg.ToUpper
             g_Variables(1, g_VariableIndex) = value
@@ -630,7 +630,7 @@ Partial Public Class Frm_ScripGPIB
     Public Sub Op_Morethan(ByVal argstr As String)
         Dim arg1 As String
         Dim arg2 As String
-        Dim phase As Integer
+        Dim varIndex As Integer
 
         arg1 = Trim(GetArgument(argstr))
         If arg1.Length = 0 Then
@@ -639,7 +639,7 @@ Partial Public Class Frm_ScripGPIB
         End If
         If arg1(0) = "@" Then
             If arg1.Length > 1 Then
-                If Op_VarExist(arg1.Substring(1), phase) Then
+                If Op_VarExist(arg1.Substring(1), varIndex) Then
                     arg1 = Op_Get(arg1.Substring(1))
                 End If
             Else
@@ -653,7 +653,7 @@ Partial Public Class Frm_ScripGPIB
         End If
         If arg2(0) = "@" Then
             If arg2.Length > 1 Then
-                If Op_VarExist(arg2.Substring(1), phase) Then
+                If Op_VarExist(arg2.Substring(1), varIndex) Then
                     arg2 = Op_Get(arg2.Substring(1))
                 End If
             Else
@@ -688,7 +688,7 @@ Partial Public Class Frm_ScripGPIB
     End Sub
     Public Sub Op_StatAdd(ByVal argstr As String)
         Dim arg As String
-        Dim phase As Integer
+        Dim varIndex As Integer
         Dim value As Decimal
 
         StopTimer()
@@ -698,8 +698,8 @@ Partial Public Class Frm_ScripGPIB
             Exit Sub
         End If
         If arg(0) = "@" Then
-            If Op_VarExist(arg.Substring(1), phase) Then
-                arg = g_Variables(1, phase)
+            If Op_VarExist(arg.Substring(1), varIndex) Then
+                arg = g_Variables(1, varIndex)
             Else
                 ErrorDisplay("Variable not found")
                 Exit Sub
@@ -727,7 +727,7 @@ Partial Public Class Frm_ScripGPIB
         Dim arg As String
         Dim value As Decimal
         Dim i As Integer
-        Dim phase As Integer
+        Dim varIndex As Integer
         Dim result As Decimal
 
         value = 0
@@ -746,8 +746,8 @@ Partial Public Class Frm_ScripGPIB
         Next
         ' Decimal division, e.g. values 1, 2 and 4 give 7 / 3 = 2.3333333333333333333333333333.
         result = value / g_StatIndex
-        If Op_VarExist(arg, phase) Then
-            g_Variables(1, phase) = result.ToString
+        If Op_VarExist(arg, varIndex) Then
+            g_Variables(1, varIndex) = result.ToString
         Else
             g_Variables(0, g_VariableIndex) = arg
             g_Variables(1, g_VariableIndex) = result.ToString
@@ -756,7 +756,7 @@ Partial Public Class Frm_ScripGPIB
     End Sub
     Public Sub Op_StatNum(ByVal argstr As String)
         Dim arg As String
-        Dim phase As Integer
+        Dim varIndex As Integer
 
         arg = Trim(GetArgument(argstr)).ToUpper
         If arg.Length = 0 Then
@@ -764,8 +764,8 @@ Partial Public Class Frm_ScripGPIB
             Exit Sub
         End If
 
-        If Op_VarExist(arg, phase) Then
-            g_Variables(1, phase) = g_StatIndex.ToString
+        If Op_VarExist(arg, varIndex) Then
+            g_Variables(1, varIndex) = g_StatIndex.ToString
         Else
             g_Variables(0, g_VariableIndex) = arg
             g_Variables(1, g_VariableIndex) = g_StatIndex.ToString
@@ -774,7 +774,7 @@ Partial Public Class Frm_ScripGPIB
     End Sub
     Public Sub Op_Statmin(ByVal argstr As String)
         Dim arg As String
-        Dim phase As Integer
+        Dim varIndex As Integer
         Dim i As Integer
         Dim value As Decimal
 
@@ -794,8 +794,8 @@ Partial Public Class Frm_ScripGPIB
                 value = g_StatBuffer(i)
             End If
         Next
-        If Op_VarExist(arg, phase) Then
-            g_Variables(1, phase) = value.ToString
+        If Op_VarExist(arg, varIndex) Then
+            g_Variables(1, varIndex) = value.ToString
         Else
             g_Variables(0, g_VariableIndex) = arg
             g_Variables(1, g_VariableIndex) = value.ToString
@@ -804,7 +804,7 @@ Partial Public Class Frm_ScripGPIB
     End Sub
     Public Sub Op_Statmax(ByVal argstr As String)
         Dim arg As String
-        Dim phase As Integer
+        Dim varIndex As Integer
         Dim i As Integer
         Dim value As Decimal
 
@@ -824,8 +824,8 @@ Partial Public Class Frm_ScripGPIB
                 value = g_StatBuffer(i)
             End If
         Next
-        If Op_VarExist(arg, phase) Then
-            g_Variables(1, phase) = value.ToString
+        If Op_VarExist(arg, varIndex) Then
+            g_Variables(1, varIndex) = value.ToString
         Else
             g_Variables(0, g_VariableIndex) = arg
             g_Variables(1, g_VariableIndex) = value.ToString
