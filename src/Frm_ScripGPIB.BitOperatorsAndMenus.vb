@@ -757,7 +757,7 @@ Partial Public Class Frm_ScripGPIB
 
     Private Sub Btn_Step_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Step.Click
         Dim lines() As String
-        Dim vRowPointer As Integer
+        Dim vSlot As Integer
         Dim vSelect As Integer
 
 
@@ -788,12 +788,12 @@ Partial Public Class Frm_ScripGPIB
             End If
 
             ' Slett alle definerte variabler
-            For vRowPointer = 0 To 99
+            For vSlot = 0 To 99
                 ' Clears the 100 variable slots. Row 0 holds names and row 1 holds values, both as
                 ' strings.
-                g_Variables(0, vRowPointer) = ""
-                g_Variables(1, vRowPointer) = ""
-            Next vRowPointer
+                g_Variables(0, vSlot) = ""
+                g_Variables(1, vSlot) = ""
+            Next vSlot
             g_VariableIndex = 0
 
             btn_Run.Enabled = False

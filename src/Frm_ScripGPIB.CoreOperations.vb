@@ -111,7 +111,7 @@ Partial Public Class Frm_ScripGPIB
             Op_Stop("")
         End If
         'restore debug features
-        g_Restore()
+        RestoreRunControls()
     End Sub
 
 
@@ -130,14 +130,14 @@ Partial Public Class Frm_ScripGPIB
             Op_Stop("")
         End If
         'restore debug features
-        g_Restore()
+        RestoreRunControls()
     End Sub
 
     ''' <summary>
     ''' Puts the run controls back to their idle state after an error has halted the script, so a
     ''' new run can start also when Execution logging is off and Op_Stop was not called.
     ''' </summary>
-    Private Sub g_Restore()
+    Private Sub RestoreRunControls()
         btn_Run.Enabled = True
         btn_Pause.Enabled = False
         btn_Cont.Enabled = False

@@ -560,7 +560,7 @@ Partial Public Class Frm_ScripGPIB
         Dim l_buffer As String
         Dim varIndex As Integer
         Dim l_numBytes As Integer
-        Dim l_startByte As Integer
+        Dim l_countDigits As Integer
         Dim varIndex2 As Integer
 
         StopTimer()
@@ -589,8 +589,8 @@ Partial Public Class Frm_ScripGPIB
         ' the byte count. "#3100..." means 3 count digits and 100 data bytes.
         If (Strings.Left(l_buffer, 1) = "#") Then
             Try
-                l_startByte = Asc(Mid(l_buffer, 2, 1)) - AscW("0")
-                l_numBytes = Convert.ToInt32(Mid(l_buffer, 3, l_startByte))
+                l_countDigits = Asc(Mid(l_buffer, 2, 1)) - AscW("0")
+                l_numBytes = Convert.ToInt32(Mid(l_buffer, 3, l_countDigits))
             Catch ex As Exception
                 ErrorDisplay("Not a binary buffer")
                 Exit Sub
@@ -620,7 +620,7 @@ Partial Public Class Frm_ScripGPIB
         Dim l_buffer As String
         Dim varIndex As Integer
         Dim l_numWords As Integer
-        Dim l_startByte As Integer
+        Dim l_countDigits As Integer
         Dim varIndex2 As Integer
 
         StopTimer()
@@ -647,9 +647,9 @@ Partial Public Class Frm_ScripGPIB
 
         If (Strings.Left(l_buffer, 1) = "#") Then
             Try
-                l_startByte = Asc(Mid(l_buffer, 2, 1)) - AscW("0")
+                l_countDigits = Asc(Mid(l_buffer, 2, 1)) - AscW("0")
                 ' Whole words only: 7 bytes gives 3 words, 5 bytes gives 2.
-                l_numWords = Convert.ToInt32(Mid(l_buffer, 3, l_startByte)) \ 2
+                l_numWords = Convert.ToInt32(Mid(l_buffer, 3, l_countDigits)) \ 2
             Catch ex As Exception
                 ErrorDisplay("Not a binary buffer")
                 Exit Sub
@@ -682,7 +682,7 @@ Partial Public Class Frm_ScripGPIB
         Dim l_block As String
         Dim varIndex As Integer
         Dim l_numBytes As Integer
-        Dim l_startByte As Integer
+        Dim l_countDigits As Integer
 
         l_str = Trim(GetArgument(argstr))
 
@@ -700,8 +700,8 @@ Partial Public Class Frm_ScripGPIB
 
         If (Strings.Left(l_block, 1) = "#") Then
             Try
-                l_startByte = Asc(Mid(l_block, 2, 1)) - AscW("0")
-                l_numBytes = Convert.ToInt32(Mid(l_block, 3, l_startByte))
+                l_countDigits = Asc(Mid(l_block, 2, 1)) - AscW("0")
+                l_numBytes = Convert.ToInt32(Mid(l_block, 3, l_countDigits))
             Catch ex As Exception
                 ErrorDisplay("Not a binary buffer")
                 Exit Sub
@@ -714,7 +714,7 @@ Partial Public Class Frm_ScripGPIB
         ' The payload length is the total length minus the '#', the digit-count character and the
         ' count digits. For "#15abc" that is 6 - 1 - 2 = 3, below the declared 5, so the flag is
         ' set. Any trailing characters in the variable count as payload.
-        If (l_block.Length - l_startByte - 2) < l_numBytes Then
+        If (l_block.Length - l_countDigits - 2) < l_numBytes Then
             g_LastComparsion = True
         Else
             g_LastComparsion = False

@@ -160,11 +160,11 @@ Partial Public Class Frm_ScripGPIB
             ' Val returns 0 for text that is not a number, and Timer.Interval rejects values below
             ' 1. Such input, and any negative value, is therefore raised to 1 ms: "abc" gives 1
             ' and "-5" gives 1. A number beyond the Integer range makes CInt throw.
-            Dim d As Integer = CInt(Val(tb_Speed.Text))
-            If d <= 0 Then
-                d = 1
+            Dim interval As Integer = CInt(Val(tb_Speed.Text))
+            If interval <= 0 Then
+                interval = 1
             End If
-            tmr_Run.Interval = d
+            tmr_Run.Interval = interval
             StartTimer()
             g_ScriptRun = True
         End If
@@ -219,11 +219,11 @@ Partial Public Class Frm_ScripGPIB
         StepToolStripMenuItem.Enabled = False
         StopToolStripMenuItem.Enabled = True
         SetTimeOut()
-        Dim c As Integer = CInt(Val(tb_Speed.Text))
-        If c <= 0 Then
-            c = 1
+        Dim interval As Integer = CInt(Val(tb_Speed.Text))
+        If interval <= 0 Then
+            interval = 1
         End If
-        tmr_Run.Interval = c
+        tmr_Run.Interval = interval
         StartTimer()
         g_ScriptRun = True
     End Sub

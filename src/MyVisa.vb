@@ -40,14 +40,13 @@ Module myvisa
         End If
     End Sub
     Public Sub Mv_SendVISA(ByVal command As String, ByVal session As Integer)
-        Dim igpibadress2 As Integer = session
         Dim tosend As Byte() = System.Text.Encoding.Default.GetBytes(command)
         ' The byte count comes from command.Length. viWrite overwrites retCount with the number of
         ' bytes it actually sent.
         Dim retCount As Integer = command.Length
         Dim sendcount As Integer = command.Length
 
-        g_VisaError = visa32.viWrite(igpibadress2, tosend, sendcount, retCount)
+        g_VisaError = visa32.viWrite(session, tosend, sendcount, retCount)
         If g_VisaError < 0 Then
             GetErrorDesc(session)
         End If
@@ -93,10 +92,10 @@ Module myvisa
         End If
     End Sub
 
-    Private Sub GetErrorDesc(ByVal resourcemanager As Integer)
+    Private Sub GetErrorDesc(ByVal session As Integer)
         ' viStatusDesc needs a buffer of at least 256 characters.
         Dim Buffer As New System.Text.StringBuilder(256)
-        visa32.viStatusDesc(resourcemanager, g_VisaError, Buffer)
+        visa32.viStatusDesc(session, g_VisaError, Buffer)
         g_VisaErrorStr = Buffer.ToString
     End Sub
 
