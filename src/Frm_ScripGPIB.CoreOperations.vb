@@ -651,9 +651,8 @@ Partial Public Class Frm_ScripGPIB
                 End If
             End If
             If readbuff.Length > 0 Then
-                ' c_Speed is 10, the line-feed code, so one trailing line feed is removed from the
-                ' reply. A carriage return before it stays.
-                If Asc(Microsoft.VisualBasic.Right(readbuff, 1)) = c_Speed Then
+                ' One trailing line feed is removed from the reply. A carriage return before it stays.
+                If Microsoft.VisualBasic.Right(readbuff, 1) = vbLf Then
                     readbuff = Microsoft.VisualBasic.Left(readbuff, readbuff.Length - 1)
                 End If
             End If

@@ -420,7 +420,7 @@ Partial Public Class Frm_ScripGPIB
         ' opened stays open after the script stops.
         If g_Connected = False AndAlso g_OpenedVisaSession > 0 Then
             myvisa.Mv_CloseVisa(g_OpenedVisaSession)
-            g_OpenedVisaSession = Nothing
+            g_OpenedVisaSession = 0
         End If
     End Sub
     Public Sub Op_Speed(ByVal argstr)
@@ -432,7 +432,7 @@ Partial Public Class Frm_ScripGPIB
 
         arg = Trim(GetArgument(argstr))
         ' With no argument the speed defaults to 10 ms per timer tick.
-        If arg.Length = 0 Then arg = "10"
+        If arg.Length = 0 Then arg = c_Speed.ToString
 
         If arg(0) = "@" Then
             If Op_VarExist(arg.Substring(1), varIndex) Then

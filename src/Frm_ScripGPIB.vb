@@ -5,10 +5,7 @@ Partial Public Class Frm_ScripGPIB
     Inherits System.Windows.Forms.Form
 
     Const c_Speed As Integer = 10
-    ''' <summary>
-    ''' Evaluates to 10000.
-    ''' </summary>
-    Const c_Timeout As Integer = 5 * 2 * 1000
+    Const c_Timeout As Integer = 10000
 
     Dim g_Stop As Boolean
     Dim g_Stepp As Boolean
