@@ -372,23 +372,23 @@ Partial Public Class Frm_ScripGPIB
     ''' the menu item does nothing.
     ''' </summary>
     Private Sub SelectAllToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectAllToolStripMenuItem.Click
-        If ((g_ActiveTextbox = 1)) Then
+        If g_ActiveTextbox = 1 Then
             tb_Script.SelectAll()
         End If
 
-        If ((g_ActiveTextbox = 2)) Then
+        If g_ActiveTextbox = 2 Then
             tb_Speed.SelectAll()
         End If
 
-        If ((g_ActiveTextbox = 3)) Then
+        If g_ActiveTextbox = 3 Then
             tb_Output.SelectAll()
         End If
 
-        If ((g_ActiveTextbox = 4)) Then
+        If g_ActiveTextbox = 4 Then
             cb_VisaAdr.SelectAll()
         End If
 
-        If ((g_ActiveTextbox = 5)) Then
+        If g_ActiveTextbox = 5 Then
             tb_TimeOut.SelectAll()
         End If
 
@@ -438,19 +438,19 @@ Partial Public Class Frm_ScripGPIB
     End Sub
 
     Private Sub CopyToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyToolStripMenuItem.Click
-        If ((g_ActiveTextbox = 1)) Then
+        If g_ActiveTextbox = 1 Then
             tb_Script.Copy()
         End If
 
-        If ((g_ActiveTextbox = 2)) Then
+        If g_ActiveTextbox = 2 Then
             tb_Speed.Copy()
         End If
 
-        If ((g_ActiveTextbox = 3)) Then
+        If g_ActiveTextbox = 3 Then
             tb_Output.Copy()
         End If
 
-        If ((g_ActiveTextbox = 4)) Then
+        If g_ActiveTextbox = 4 Then
             ' ComboBox has no Copy method, so the selection is put on the clipboard directly.
             ' Clipboard.SetText throws on an empty string, which is why the length is checked
             ' first.
@@ -459,32 +459,32 @@ Partial Public Class Frm_ScripGPIB
             End If
         End If
 
-        If ((g_ActiveTextbox = 5)) Then
+        If g_ActiveTextbox = 5 Then
             tb_TimeOut.Copy()
         End If
     End Sub
 
     Private Sub PasteToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PasteToolStripMenuItem.Click
-        If ((g_ActiveTextbox = 1)) Then
+        If g_ActiveTextbox = 1 Then
             tb_Script.Paste()
         End If
 
-        If ((g_ActiveTextbox = 2)) Then
+        If g_ActiveTextbox = 2 Then
             tb_Speed.Paste()
         End If
 
-        If ((g_ActiveTextbox = 3)) Then
+        If g_ActiveTextbox = 3 Then
             tb_Output.Paste()
         End If
 
-        If ((g_ActiveTextbox = 4)) Then
+        If g_ActiveTextbox = 4 Then
             ' Deleting the selection first makes the paste replace it. The clipboard text then
             ' goes in at the caret.
             cb_VisaAdr.SelectedText = ""
             cb_VisaAdr.Text = cb_VisaAdr.Text.Insert(cb_VisaAdr.SelectionStart, Clipboard.GetText)
         End If
 
-        If ((g_ActiveTextbox = 5)) Then
+        If g_ActiveTextbox = 5 Then
             tb_TimeOut.Paste()
         End If
     End Sub
@@ -702,29 +702,29 @@ Partial Public Class Frm_ScripGPIB
     ''' boxes they do nothing.
     ''' </summary>
     Private Sub CutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CutToolStripMenuItem.Click
-        If ((g_ActiveTextbox = 1)) Then
+        If g_ActiveTextbox = 1 Then
             tb_Script.Cut()
         End If
 
-        If ((g_ActiveTextbox = 2)) Then
+        If g_ActiveTextbox = 2 Then
             tb_Speed.Cut()
         End If
 
-        If ((g_ActiveTextbox = 3)) Then
+        If g_ActiveTextbox = 3 Then
             tb_Output.Cut()
         End If
     End Sub
 
     Private Sub UndoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UndoToolStripMenuItem.Click
-        If ((g_ActiveTextbox = 1)) Then
+        If g_ActiveTextbox = 1 Then
             tb_Script.Undo()
         End If
 
-        If ((g_ActiveTextbox = 2)) Then
+        If g_ActiveTextbox = 2 Then
             tb_Speed.Undo()
         End If
 
-        If ((g_ActiveTextbox = 3)) Then
+        If g_ActiveTextbox = 3 Then
             tb_Output.Undo()
         End If
 
@@ -932,7 +932,6 @@ Partial Public Class Frm_ScripGPIB
     End Sub
 
     Private Sub Bt_ConnExp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bt_ConnExp.Click
-        Dim tProcess As New Process
         Try
             ' Launches a fixed install path. If the tool is not installed, the exception is
             ' ignored and nothing happens.
@@ -942,7 +941,6 @@ Partial Public Class Frm_ScripGPIB
     End Sub
 
     Private Sub Btm_ComExp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btm_ComExp.Click
-        Dim tProcess As New Process
         Try
             ' Same as above: a missing shortcut is ignored silently.
             Process.Start("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Keysight Command Expert\Keysight Command Expert", "")

@@ -37,7 +37,7 @@ Partial Public Class Frm_ScripGPIB
 
         ' When the count is even, Int(n / 2) picks the upper of the two middle values. For sorted
         ' 1,2,3,4 the index is 2, so the result is 3, not 2.5.
-        medianValue = sortList(Int((g_StatIndex) / 2))
+        medianValue = sortList(Int(g_StatIndex / 2))
         If Op_VarExist(l_str, varIndex) Then
             g_Variables(1, varIndex) = medianValue.ToString
         Else
@@ -162,7 +162,6 @@ Partial Public Class Frm_ScripGPIB
 
     Sub Op_StatBuffer(ByVal argstr As String)
         Dim l_str As String
-        Dim l_size As Integer
 
         ' An empty argument sizes the buffer for 2000 values.
         l_str = Trim(GetArgument(argstr))
@@ -300,7 +299,6 @@ Partial Public Class Frm_ScripGPIB
         Dim varIndex As Integer
         Dim l_str As String
         Dim l_tmpstr As String
-        Dim myStream As Stream
         Dim openFileDialog1 As New OpenFileDialog()
 
 
@@ -343,7 +341,6 @@ Partial Public Class Frm_ScripGPIB
         Dim varIndex As Integer
         Dim l_str As String
         Dim l_tmpstr As String
-        Dim myStream As Stream
         Dim saveFileDialog1 As New SaveFileDialog()
 
 
@@ -436,7 +433,6 @@ Partial Public Class Frm_ScripGPIB
     End Sub
 
     Sub Op_Subvalue(ByVal argstr As String)
-        Dim index As Integer
         Dim l_tmpstr As String
 
 
@@ -725,7 +721,6 @@ Partial Public Class Frm_ScripGPIB
 
     Sub Op_SaveBuffer(ByVal argstr As String)
         Dim l_str As String
-        Dim i As Integer
         Dim varIndex As Integer
         Dim l_filename As String
         Dim l_filetype As String
@@ -819,7 +814,6 @@ Partial Public Class Frm_ScripGPIB
     End Sub
 
     Sub Op_Break(ByVal argstr As String, ByRef truebp As Boolean)
-        Dim l_BreakLine As String
         Dim l_Rows() As String
         Dim l_linep As Integer
 

@@ -46,7 +46,6 @@ Partial Public Class Frm_ScripGPIB
     Dim g_saved As Boolean = True
     Dim g_Filename As String = ""
 
-    Dim sw As Object
     Private WithEvents DocToPrint As New PrintDocument
     Private WithEvents LoggToPrint As New PrintDocument
 
