@@ -1,9 +1,5 @@
 'Displays binary response in a easy readiable form
-Imports System.Windows
-Imports System.Drawing
 Imports System.Drawing.Printing
-Imports Microsoft.VisualBasic
-Imports System.Windows.Forms.TextBox
 Imports System.IO
 
 ''' <summary>

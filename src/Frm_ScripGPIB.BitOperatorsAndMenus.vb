@@ -1,11 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports System
-Imports System.Threading
 Imports System.IO
-Imports System.IO.Ports
-Imports System.Drawing.Printing
-Imports Microsoft.VisualBasic.ApplicationServices
 
 
 Partial Public Class Frm_ScripGPIB

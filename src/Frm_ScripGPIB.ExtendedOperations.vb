@@ -1,5 +1,3 @@
-Imports System.IO
-
 Partial Public Class Frm_ScripGPIB
     Inherits System.Windows.Forms.Form
 

@@ -1,8 +1,3 @@
-Imports System.Windows.Forms.Control
-Imports System.Security.Permissions
-Imports System.Xml.XPath
-Imports System.Xml.Serialization
-
 Partial Public Class Frm_ScripGPIB
     Inherits System.Windows.Forms.Form
 
