@@ -1,13 +1,6 @@
 Partial Public Class Frm_ScripGPIB
     Inherits System.Windows.Forms.Form
 
-    'script memory
-
-    'opend GPIB
-    'Loop and Next variables
-    'Read
-
-
     ''' <summary>
     ''' Consumes argstr completely and joins every part with no separator. A part starting with @ is
     ''' replaced by that variable's value, and an unknown name gives "". An empty quoted part ("")

@@ -1,14 +1,6 @@
 Partial Public Class Frm_ScripGPIB
     Inherits System.Windows.Forms.Form
 
-#Region "global variables"
-
-#End Region
-
-#Region "Controls"
-
-#End Region
-
 #Region "Script functions"
 
     ''' <summary>
