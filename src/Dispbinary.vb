@@ -50,9 +50,8 @@ Public Class Dispbinary
 
         If saveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-            Dim fn As String = saveFileDialog1.FileName()
             ' Each character goes back to the byte that the read made it from, with no line break.
-            Dim sw As New BinaryWriter(File.Create(fn))
+            Dim sw As New BinaryWriter(File.Create(saveFileDialog1.FileName))
             sw.Write(Array.ConvertAll(dbBuffer.ToCharArray(), Function(c) CByte(Asc(c))))
             sw.Close()
         End If
@@ -71,15 +70,13 @@ Public Class Dispbinary
 
         If saveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-            Dim fn As String = saveFileDialog1.FileName()
-
             ' A size of exactly "16" picks words. Anything else, including Nothing, picks bytes.
             If dbBufferSize = "16" Then
                 tsvBuffer = BinaryToWords(dbBuffer, False)
             Else
                 tsvBuffer = BinaryToByte(dbBuffer, False)
             End If
-            Dim sw As New StreamWriter(fn, False)
+            Dim sw As New StreamWriter(saveFileDialog1.FileName, False)
             sw.WriteLine(tsvBuffer)
             sw.Close()
         End If
@@ -97,14 +94,12 @@ Public Class Dispbinary
 
         If saveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-            Dim fn As String = saveFileDialog1.FileName()
-
             If dbBufferSize = "16" Then
                 csvBuffer = BinaryToWords(dbBuffer, True)
             Else
                 csvBuffer = BinaryToByte(dbBuffer, True)
             End If
-            Dim sw As New StreamWriter(fn, False)
+            Dim sw As New StreamWriter(saveFileDialog1.FileName, False)
 
             sw.WriteLine(csvBuffer)
             sw.Close()
@@ -203,8 +198,7 @@ Public Class Dispbinary
 
         If saveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-            Dim fn As String = saveFileDialog1.FileName()
-            Dim sw As New StreamWriter(fn, False)
+            Dim sw As New StreamWriter(saveFileDialog1.FileName, False)
             sw.WriteLine(tb_Message.Text)
             sw.Close()
         End If

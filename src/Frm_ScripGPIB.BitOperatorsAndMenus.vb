@@ -327,9 +327,9 @@ Partial Public Class Frm_ScripGPIB
             Try
                 numType = stringToConvert.Substring(0, 2)
                 If ((numType = "&B") Or (numType = "&b")) Then
-                    Return Convert.ToDecimal(Convert.ToInt32(stringToConvert.Substring(2), 2))
+                    Return Convert.ToInt32(stringToConvert.Substring(2), 2)
                 ElseIf ((numType = "&H") Or (numType = "&h")) Then
-                    Return Convert.ToDecimal(Convert.ToInt32(stringToConvert.Substring(2), 16))
+                    Return Convert.ToInt32(stringToConvert.Substring(2), 16)
                 Else
                     Return Convert.ToDecimal(stringToConvert)
                 End If
@@ -510,8 +510,7 @@ Partial Public Class Frm_ScripGPIB
 
         If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
             g_Filename = sfd.FileName
-            Dim name As String = sfd.FileName
-            Dim writer As New StreamWriter(name, False)
+            Dim writer As New StreamWriter(g_Filename, False)
             ' WriteLine adds a line break after the text. StreamWriter writes UTF-8 by default,
             ' and False overwrites any existing file.
             writer.WriteLine(tb_Script.Text)
@@ -588,9 +587,8 @@ Partial Public Class Frm_ScripGPIB
         If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Dim reader As StreamReader = Nothing
             Try
-                Dim readfilename As String = dlg.FileName
                 g_Filename = dlg.FileName
-                reader = New StreamReader(readfilename)
+                reader = New StreamReader(g_Filename)
 
                 tb_Script.Text = reader.ReadToEnd
                 g_saved = True
@@ -669,8 +667,7 @@ Partial Public Class Frm_ScripGPIB
         sfd.Title = "Save Log..."
 
         If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim name As String = sfd.FileName
-            Dim writer As New StreamWriter(name, False)
+            Dim writer As New StreamWriter(sfd.FileName, False)
             writer.WriteLine(tb_Output.Text)
             writer.Close()
 

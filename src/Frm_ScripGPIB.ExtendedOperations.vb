@@ -994,7 +994,7 @@ Partial Public Class Frm_ScripGPIB
             Exit Sub
         End If
 
-        If CInt(useVal And (2 ^ bitNumber)) = 0 Then
+        If (useVal And (2 ^ bitNumber)) = 0 Then
             g_LastComparsion = False
         Else
             g_LastComparsion = True
